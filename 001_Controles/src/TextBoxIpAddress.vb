@@ -1,0 +1,32 @@
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+
+Public Class TextBoxIpAddress
+    Inherits TextBox
+    Private req As New RegularExpressionValidator
+    Private mstrmensaje As String = "IP Invalida"
+
+    Public Property MensajeError() As String
+        Get
+            Return mstrmensaje
+        End Get
+        Set(ByVal value As String)
+            mstrmensaje = value
+        End Set
+    End Property
+
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        req.ControlToValidate = Me.ID
+        req.ErrorMessage = mstrmensaje
+        req.Display = ValidatorDisplay.Dynamic
+        req.ValidationExpression = "^(\d{1,2}|1\d\d|2[0-4]\d|25[0-5])\.(\d{1,2}|1\d\d|2[0-4]\d|25[0-5])\.(\d{1,2}|1\d\d|2[0-4]\d|25[0-5])\.(\d{1,2}|1\d\d|2[0-4]\d|25[0-5])$"
+        Me.Controls.Add(New LiteralControl("&nbsp;"))
+        Me.Controls.Add(req)
+        MyBase.OnInit(e)
+    End Sub
+
+    Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
+        MyBase.Render(writer)
+        req.RenderControl(writer)
+    End Sub
+End Class
