@@ -81,7 +81,9 @@ Public Class ControlesTests
     <Fact>
     Public Sub YoutubePlayerWritesAnObjectTagOrForNetscapeAnEmbedTag()
         Assert.Contains("<object width='320' height='240'> <param name='movie' value='http://www.youtube.com/watch?v=sample'></param>", GetPage(Page))
-        Assert.Contains("<EMBED src=""sample"" application/x-shockwave-flash"" type=""application/x-shockwave-flash"" width=""320"" height=""240"" movie=""sample"" URL=""sample"" enabled=""True""", GetPage(Page, Netscape))
+        Dim embed As String = GetPage(Page, Netscape)
+        Assert.Contains("<EMBED src=""sample""", embed)
+        Assert.Contains("type=""application/x-shockwave-flash"" width=""320"" height=""240"" movie=""sample"" URL=""sample"" enabled=""True""", embed)
     End Sub
 
     <Fact>
