@@ -10,7 +10,7 @@ host=$!
 trap 'kill $host 2>/dev/null; wait $host; rm -f "$log"' EXIT
 # The first request compiles the page, which takes some seconds.
 for _ in $(seq 180); do
-  curl -s -o /dev/null "http://127.0.0.1:$EXAMPLE_PORT/" && break
+  curl -sf -o /dev/null "http://127.0.0.1:$EXAMPLE_PORT/" && break
   kill -0 $host 2>/dev/null || { cat "$log"; exit 1; }
   sleep 1
 done
