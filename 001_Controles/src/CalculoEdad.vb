@@ -128,7 +128,7 @@ Public Class CalculoEdad
             Dim CEMonth As Integer = Month(Now)
             Dim CEDay As Integer = Microsoft.VisualBasic.Day(Now)
             If CEDay < DEDay Then
-                CEDay += 30
+                CEDay += Math.Max(Date.DaysInMonth(Year(Now.AddMonths(-1)), Month(Now.AddMonths(-1))), DEDay)
                 CEMonth -= 1
             End If
             If CEMonth < DEMonth Then

@@ -14,7 +14,7 @@ Public Class ConfirmButton
     End Property
 
     Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
-        Attributes("OnClick") = "return confirm('" & mstrconfirmation & "')"
+        Attributes("OnClick") = "return confirm('" & System.Web.HttpUtility.JavaScriptStringEncode(mstrconfirmation) & "')"
 
         MyBase.Render(writer)
     End Sub

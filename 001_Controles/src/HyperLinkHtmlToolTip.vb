@@ -54,6 +54,7 @@ Public Class HyperLinkHtmlToolTip
             If MyBase.EnableViewState Then
                 Return CType(ViewState("ToolTipHtmlText"), String)
             End If
+            Return Me.mstrToolTipTextoHtml
         End Get
         Set(ByVal Value As String)
             If MyBase.EnableViewState Then ViewState("ToolTipHtmlText") = Value

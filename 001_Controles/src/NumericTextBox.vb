@@ -23,7 +23,7 @@ Public Class NumericTextBox
         If _IncluirValidacion Then
             ' Both numbers are written into the call as script literals. Decimales 2 with default
             ' 0 gives ChequearNumero(this,2,0).
-            Dim sOnChange As String = "javascript:ChequearNumero(this," & _Decimales.ToString & "," & _ValorPreDefinido.ToString & ");"
+            Dim sOnChange As String = "javascript:ChequearNumero(this," & _Decimales.ToString & "," & _ValorPreDefinido.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");"
             Attributes.Add("onchange", sOnChange)
         End If
 
@@ -51,9 +51,10 @@ Public Class NumericTextBox
         cadenaOC.Append("    fieldName.value=mdefault;").Append(nl)
         cadenaOC.Append(" } else {").Append(nl)
         ' With decimals 2, 1.25 gives 125 on both sides and is kept. 1.255 gives 125.5 against 125
-        ' and is replaced by the default.
-        cadenaOC.Append("    timeshundred = parseFloat(fieldName.value * Math.pow(10, decimals));").Append(nl)
-        cadenaOC.Append("    integervalue = parseInt(parseFloat(fieldName.value) * Math.pow(10, decimals));").Append(nl)
+        ' and is replaced by the default. The product is rounded to 15 significant digits, so 1.15
+        ' gives 115 and not 114.99999999999999.
+        cadenaOC.Append("    timeshundred = parseFloat((fieldName.value * Math.pow(10, decimals)).toPrecision(15));").Append(nl)
+        cadenaOC.Append("    integervalue = parseInt(timeshundred);").Append(nl)
         cadenaOC.Append("    if (timeshundred != integervalue) {").Append(nl)
         cadenaOC.Append("        fieldName.value=mdefault;").Append(nl)
         cadenaOC.Append("   }").Append(nl)

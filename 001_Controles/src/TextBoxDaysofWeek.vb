@@ -19,16 +19,17 @@ Public Class TextBoxDaysofWeek
         req.ErrorMessage = mstrmensaje
         req.Display = ValidatorDisplay.Dynamic
         ' Accepts unaccented Spanish day names and abbreviations, with the capitals exactly as
-        ' written. Examples are Dom, Lun., Vie., Viernes, Sabado and Jueves.
-        req.ValidationExpression = "^(Dom|Lun|(M(art|ier))|Vie)(rnes|\.)?$|Mier(\.|coles)?$|Sab(\.|ado)?$|J((ue?)|(ueves?))\.?$"
+        ' written. Examples are Dom, Lun., Martes, Vie., Viernes, Sabado and Jueves.
+        req.ValidationExpression = "^(Dom(ingo|\.)?|Lun(es|\.)?|Mart(es|\.)?|Vie(rnes|\.)?)$|Mier(\.|coles)?$|Sab(\.|ado)?$|J((ue?)|(ueves?))\.?$"
         Me.Controls.Add(New LiteralControl("&nbsp;"))
         Me.Controls.Add(req)
         MyBase.OnInit(e)
     End Sub
 
     Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
-        ' MaxLength is forced to 8 at every render, replacing any earlier value.
-        MyBase.MaxLength = 8
+        ' MaxLength is forced to 9, the length of Miercoles, at every render, replacing any earlier
+        ' value.
+        MyBase.MaxLength = 9
         MyBase.Render(writer)
         req.RenderControl(writer)
     End Sub

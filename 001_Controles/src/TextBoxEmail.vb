@@ -24,7 +24,7 @@ Public Class TextBoxEmail
         ' validator's message.
         req.ErrorMessage = mstrmensaje
         req.Display = ValidatorDisplay.Dynamic
-        req.ValidationExpression = "(^[0-9a-zA-Z]+(?:[._][0-9a-zA-Z]+)*)@([0-9a-zA-Z]+(?:[._-][0-9a-zA-Z]+)*\.[0-9a-zA-Z]{2,3})$"
+        req.ValidationExpression = "(^[0-9a-zA-Z]+(?:[._+-][0-9a-zA-Z]+)*)@([0-9a-zA-Z]+(?:[._-][0-9a-zA-Z]+)*\.[0-9a-zA-Z]{2,})$"
         Me.Controls.Add(New LiteralControl("&nbsp;"))
         Me.Controls.Add(req)
         MyBase.OnInit(e)

@@ -19,9 +19,9 @@ Public Class TextBoxHora
         req.ControlToValidate = Me.ID
         req.ErrorMessage = mstrmensaje
         req.Display = ValidatorDisplay.Dynamic
-        ' 12-hour times need one space and AM or PM, as in 9:30 PM. The 24-hour branch checks only
-        ' the first two characters, 00 to 23.
-        req.ValidationExpression = "^((0?[1-9]|1[012])(:[0-5]\d){0,2}(\ [AP]M))$|^([01]\d|2[0-3])"
+        ' 12-hour times need one space and AM or PM, as in 9:30 PM. 24-hour times take two digits
+        ' for the hour, 00 to 23, as in 14:30.
+        req.ValidationExpression = "^((0?[1-9]|1[012])(:[0-5]\d){0,2}(\ [AP]M))$|^([01]\d|2[0-3])(:[0-5]\d){0,2}$"
         Me.Controls.Add(New LiteralControl("&nbsp;"))
         Me.Controls.Add(req)
         MyBase.OnInit(e)

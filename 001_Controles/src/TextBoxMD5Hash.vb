@@ -19,9 +19,8 @@ Public Class TextBoxMD5Hash
         req.ControlToValidate = ID
         req.ErrorMessage = mstrmensaje
         req.Display = ValidatorDisplay.Dynamic
-        ' Requires exactly 32 characters, each a lowercase letter or a digit. Any uppercase letter
-        ' makes the value fail.
-        req.ValidationExpression = "^([a-z0-9]{32})$"
+        ' Requires exactly 32 hexadecimal digits, in either case.
+        req.ValidationExpression = "^([a-fA-F0-9]{32})$"
         Controls.Add(New LiteralControl("&nbsp;"))
         Controls.Add(req)
         MyBase.OnInit(e)

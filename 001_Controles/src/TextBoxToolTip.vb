@@ -54,12 +54,11 @@ Public Class TextBoxToolTip
     <Bindable(True), Description("HTML que se mostrará en el ToolTip")> _
     Public Property ToolTipHtmlText() As String
         Get
-            ' With view state off this returns Nothing even after a set, so the hidden div renders
-            ' empty.
+            ' With view state off the text kept in the field is returned.
             If Me.EnableViewState Then
                 Return CStr(Me.ViewState("ToolTipHtmlText"))
             Else
-                Return Nothing
+                Return mstrToolTipTextoHtml
             End If
         End Get
         Set(ByVal Value As String)

@@ -17,7 +17,7 @@ Public Class ControlesTests
     Public Sub CalculoEdadGivesTheAgeInYearsMonthsAndDays()
         Dim today As Date = Date.Today
         Dim days As Integer = today.Day - 20, months As Integer = today.Month - 3, years As Integer = today.Year - 1990
-        If days < 0 Then days += 30 : months -= 1
+        If days < 0 Then days += Date.DaysInMonth(today.AddMonths(-1).Year, today.AddMonths(-1).Month) : months -= 1
         If months < 0 Then months += 12 : years -= 1
         Dim html As String = PostBack(Page, GetPage(Page), "age$txtName", "Ana", "age$txtDOB", "1990-03-20", "age$btnResult", "Result")
         Assert.Equal(String.Format("Ana Su edad es: {0:00} year(s), {1:00} month(s) and {2:00} day(s)", years, months, days), Result(html))
@@ -30,15 +30,16 @@ Public Class ControlesTests
     End Sub
 
     <Theory>
-    <InlineData("daysofweek", "Lun.", "Monday", "Not a day of the week")>
-    <InlineData("email", "ana@example.com", "ana@example", "Not an email address")>
+    <InlineData("daysofweek", "Lunes", "Lunrnes", "Not a day of the week")>
+    <InlineData("email", "ana-maria+news@example.info", "ana@example", "Not an email address")>
     <InlineData("foldername", "Reports", "a/b", "Not a folder name")>
     <InlineData("hora", "9:30 PM", "25", "Not an hour")>
+    <InlineData("hora", "14:30", "14:60", "Not an hour")>
     <InlineData("isbn", "ISBN 0-306-40615-2", "0-306-40615-2", "Not an ISBN")>
     <InlineData("intnumber", "(+39) 06-1234", "06-ABC", "Not an international number")>
     <InlineData("ipaddress", "127.0.0.1", "256.1.1.1", "Not an IP address")>
     <InlineData("limitdigits", "12345.67", "123456", "Not a number of up to five digits")>
-    <InlineData("md5hash", "d41d8cd98f00b204e9800998ecf8427e", "D41D8CD98F00B204E9800998ECF8427E", "Not an MD5 hash")>
+    <InlineData("md5hash", "D41D8CD98F00B204E9800998ECF8427E", "g41d8cd98f00b204e9800998ecf8427e", "Not an MD5 hash")>
     <InlineData("productkey", "ABCDE-12345-FGHJK-6789A-BCDEF", "ABCDE-12345-FGHJK-6789A-BCDE0", "Not a product key")>
     <InlineData("macaddress", "00:1A:2B:3C:4D:5E", "00-1A-2B-3C-4D-5E", "Not a MAC address")>
     <InlineData("password", "abc123", "abcdef", "Not a valid password")>
@@ -95,6 +96,16 @@ Public Class ControlesTests
     End Sub
 
     <Fact>
+    Public Sub NumericTextBoxReplacesOnlyAValueThatIsNotANumberOrHasTooManyDecimals()
+        Dim engine As New Jint.Engine()
+        engine.Execute(Regex.Match(GetPage(Page), "function ChequearNumero[\s\S]*?(?=</script>)").Value)
+        For Each value As String In {"1.15", "1.255", "1.2.3"}
+            engine.Execute("var field = {value: '" & value & "'}; ChequearNumero(field, 2, 0);")
+            Assert.Equal(If(value = "1.15", value, "0"), engine.Evaluate("String(field.value)").ToString())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub TextBoxCapitalUpperCasesOnChange()
         Assert.Contains("id=""capital"" onChange=""javascript:this.value=this.value.toUpperCase();""", GetPage(Page))
     End Sub
@@ -114,6 +125,7 @@ Public Class ControlesTests
     <Fact>
     Public Sub ConfirmButtonAsksForConfirmation()
         Assert.Contains("onclick=""return confirm(&#39;Delete this record?&#39;);"" id=""confirm""", GetPage(Page))
+        Assert.Contains("confirm(&#39;It\u0027s gone?&#39;)", Render(New Controles.ConfirmButton() With {.getconfirmation = "It's gone?"}))
     End Sub
 
     <Fact>
@@ -130,5 +142,11 @@ Public Class ControlesTests
         Assert.Contains("onmouseover=""TopicTipOn(this, &#39;" & id & "&#39;);"" onmouseout=""TopicTipOff();""", html)
         Assert.Contains("tipOffTimeout = window.setTimeout('TopicTipOff()', 4000, 'JScript'); }", html)
         Assert.Contains("<div id='TopicTip' style='display: none;", html)
+    End Sub
+
+    <Fact>
+    Public Sub ToolTipKeepsItsHtmlWithViewStateOff()
+        Assert.Contains("none'><b>Back</b></div>", Render(New Controles.HyperLinkHtmlToolTip() With {.EnableViewState = False, .ToolTipHtmlText = "<b>Back</b>"}))
+        Assert.Contains("none'><i>Your</i> name</div>", Render(New Controles.TextBoxToolTip() With {.EnableViewState = False, .ToolTipHtmlText = "<i>Your</i> name"}))
     End Sub
 End Class
