@@ -69,13 +69,11 @@ namespace FileUploadControl
         {
             get
             {
-                if (ViewState["FilePost"] == null)
-                    return null;
-                return ViewState["FilePost"] as HttpPostedFile;
+                return mFilePost;
             }
             private set
             {
-                ViewState["FilePost"] = value;
+                mFilePost = value;
             }
         }
         #endregion
@@ -171,8 +169,9 @@ namespace FileUploadControl
             valCustomValidator.ServerValidate += new ServerValidateEventHandler(valCustomValidator_ServerValidate);
             lbUpload.Click += new EventHandler(lbUpload_Click);
             // Copied on every load so a ValidationGroup set by the page also applies to this
-            // validator.
+            // validator and to the upload link that runs it.
             valCustomValidator.ValidationGroup = ValidationGroup;
+            lbUpload.ValidationGroup = ValidationGroup;
         }
 
         /// <summary>
@@ -181,7 +180,8 @@ namespace FileUploadControl
         void valCustomValidator_ServerValidate(object source, ServerValidateEventArgs args)
         {
             // When no file was posted, args.IsValid keeps its default, so the check passes and
-            // GotFile is left as it was.
+            // GotFile is cleared, so no earlier upload is saved again.
+            GotFile = false;
             if (fuFileUpload.HasFile)
             {
                 // GotFile is set before the type and width checks, so it also ends up true for a
@@ -213,9 +213,9 @@ namespace FileUploadControl
                 //Check the dimension of the image
                 if (MinWidth > 0 && IsImage)
                 {
-                    System.Drawing.Image img = System.Drawing.Image.FromStream(fuFileUpload.PostedFile.InputStream);
                     // The width is compared in pixels, e.g. with MinWidth 800 a 640-pixel-wide
                     // image is rejected.
+                    using (System.Drawing.Image img = System.Drawing.Image.FromStream(fuFileUpload.PostedFile.InputStream))
                     if (img.PhysicalDimension.Width < MinWidth)
                     {
                         args.IsValid = false;
