@@ -135,10 +135,10 @@ Public Class CalculoEdad
                 CEMonth += 12
                 CEYear -= 1
             End If
-            Dim h1 As Integer = CEDay - DEDay
-            Dim h2 As Integer = CEMonth - DEMonth
-            Dim h3 As Integer = CEYear - DEYear
-            Return Name & " Su edad es: " & Format(h3, "00") & " year(s), " & Format(h2, "00") & " month(s) and " & Format(h1, "00") & " day(s)"
+            Dim AgeDays As Integer = CEDay - DEDay
+            Dim AgeMonths As Integer = CEMonth - DEMonth
+            Dim AgeYears As Integer = CEYear - DEYear
+            Return Name & " Su edad es: " & Format(AgeYears, "00") & " year(s), " & Format(AgeMonths, "00") & " month(s) and " & Format(AgeDays, "00") & " day(s)"
         Else
             Return "Incorrect Date."
         End If
