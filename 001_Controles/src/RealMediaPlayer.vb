@@ -39,8 +39,8 @@ Public Class RealMediaPlayer
         If Not sBrowserType.StartsWith("Netscape") Then
             ' Because RenderContents is overridden, this markup goes inside the control's own
             ' outer tag.
-            oTextBuilder.Append("<OBJECT width=""" & _width.ToString() & """ height=""" & _height.ToString() & """ CLASSID=""CLSID:CFCDAA03-8BE4-11cf-B84B-0020AFBBCCFA"" VIEWASTEXT>" + ControlChars.CrLf)
-            oTextBuilder.Append("<PARAM name=""controls"" value=""" & _controls.ToString() & """>" + ControlChars.CrLf)
+            oTextBuilder.Append("<OBJECT width=""" & _width & """ height=""" & _height & """ CLASSID=""CLSID:CFCDAA03-8BE4-11cf-B84B-0020AFBBCCFA"" VIEWASTEXT>" + ControlChars.CrLf)
+            oTextBuilder.Append("<PARAM name=""controls"" value=""" & _controls & """>" + ControlChars.CrLf)
             oTextBuilder.Append("<PARAM name=""autostart"" value=""" & _autostart & """>" + ControlChars.CrLf)
             ' The URL is written as given, so ~/ paths are not resolved. An unset videourl gives
             ' an empty src.
@@ -48,8 +48,8 @@ Public Class RealMediaPlayer
             oTextBuilder.Append("</OBJECT>")
         Else
             oTextBuilder.Append("<EMBED type=""video/vnd.rn-realvideo"" width=""" _
-                & _width.ToString() & """ height=""" & _height.ToString() & _
-                """ controls=""" & _controls.ToString() & """ autostart=""" & _autostart & """ src=""" & _url & """")
+                & _width & """ height=""" & _height & _
+                """ controls=""" & _controls & """ autostart=""" & _autostart & """ src=""" & _url & """")
             oTextBuilder.Append(">")
         End If
         output.Write(oTextBuilder.ToString())

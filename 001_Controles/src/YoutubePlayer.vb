@@ -112,7 +112,7 @@ Public Class YoutubePlayer
             browser = System.Web.HttpContext.Current.Request.Browser.Type
         End If
         If Not browser.StartsWith("Netscape") Then
-            sbr.Append("<object width='" + PlayerWidth.ToString() + "' height='" + PlayerHeight.ToString() + "'> ")
+            sbr.Append("<object width='" + PlayerWidth + "' height='" + PlayerHeight + "'> ")
             ' In this branch MovieURL is appended after watch?v=, so it is treated as the video
             ' id.
             sbr.Append("<param name='movie' value='http://www.youtube.com/watch?v=" + MovieURL + "'></param> ")
@@ -120,14 +120,14 @@ Public Class YoutubePlayer
 
             sbr.Append("<embed src='http://www.youtube.com/watch?v=" + MovieURL + "' ")
             sbr.Append("type='application/x-shockwave-flash' allowscriptaccess='" + ScriptAccess + "' ")
-            sbr.Append("allowfullscreen='True' width='" + PlayerWidth.ToString() + "' height='" + PlayerHeight.ToString() + "'> ")
+            sbr.Append("allowfullscreen='True' width='" + PlayerWidth + "' height='" + PlayerHeight + "'> ")
             sbr.Append("</embed></object>")
             output.Write(sbr)
 
         Else
             ' This branch puts the whole MovieURL into src, movie and URL. Enabled is written as
             ' True or False.
-            sbr.Append("<EMBED src=""" + MovieURL + """ application/x-shockwave-flash"" type=""application/x-shockwave-flash"" width=""" + PlayerWidth.ToString() + """ height=""" + PlayerHeight.ToString() & """ movie=""" + MovieURL + """ URL=""" + MovieURL + """ enabled=""" & Enabled & """ allowscriptaccess=""" + ScriptAccess + """ allowfullscreen=""True"" ")
+            sbr.Append("<EMBED src=""" + MovieURL + """ application/x-shockwave-flash"" type=""application/x-shockwave-flash"" width=""" + PlayerWidth + """ height=""" + PlayerHeight & """ movie=""" + MovieURL + """ URL=""" + MovieURL + """ enabled=""" & Enabled & """ allowscriptaccess=""" + ScriptAccess + """ allowfullscreen=""True"" ")
             sbr.Append(">")
             output.Write(sbr.ToString())
         End If
