@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On 
 
 '' <summary>
-'' Scrollable Detaixs Grid
+'' Scrollable Details Grid
 '' </summary>
 
 Public Class GridDesPlazable

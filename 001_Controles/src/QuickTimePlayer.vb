@@ -40,7 +40,7 @@ Public Property Width() As Integer
             ' Unset returns 200, and the setter ignores zero or negative values, so Width is
             ' always positive.
             If ViewState("Width") Is Nothing Then
-                Return 200 '200
+                Return 200
             Else
                 Return CInt(ViewState("Width"))
             End If
@@ -56,7 +56,7 @@ Public Property Width() As Integer
         Get
             ' Same rule as Width: 200 when unset, and always positive.
             If ViewState("Height") Is Nothing Then
-                Return 200 '200
+                Return 200
             Else
                 Return CInt(ViewState("Height"))
             End If
@@ -167,15 +167,13 @@ Public Property Width() As Integer
 
 
         Else
-            Dim msg As String
             Dim oHTTPBC As System.Web.HttpBrowserCapabilities
 
             ' A blank or whitespace-only MOVFile stops rendering with an exception. The width and
             ' height tests never trip, because both are always positive. The single string
             ' argument becomes the exception's parameter name.
             If (MOVFile.Trim() = "" OrElse Width = 0 OrElse Height = 0) Then
-                msg = "MOVFile property is missing"
-                Throw New ArgumentNullException(msg)
+                Throw New ArgumentNullException("MOVFile property is missing")
             End If
 
             oHTTPBC = Context.Request.Browser

@@ -17,7 +17,7 @@ Public Class TextBoxToolTip
     ''' Used only when ToolTipHtmlCss is blank. The display none setting keeps the shared div hidden
     ''' until a hover.
     ''' </summary>
-    Dim mstrToolTipStyle As String = ("display: none; position: absolute; font-size: 10px; color: black;font-family: Arial, Helvetica, sans-serif; background-color: beige;")
+    Dim mstrToolTipStyle As String = "display: none; position: absolute; font-size: 10px; color: black;font-family: Arial, Helvetica, sans-serif; background-color: beige;"
     Dim mintSegundo As Integer = 4
 
     <Description("Duración en segundos del ToolTip mostrado")> _

@@ -269,7 +269,7 @@ namespace FileUploadControl
             panel.Controls.Add(fuFileUpload);
             panel.Controls.Add(new LiteralControl("<br/>"));
 
-            valCustomValidator .ID = "valCustomValidator";
+            valCustomValidator.ID = "valCustomValidator";
             valCustomValidator.ErrorMessage = "Error";
             valCustomValidator.Text = "Text";
             panel.Controls.Add(valCustomValidator);
